@@ -786,7 +786,7 @@ Partial Public Class Dietary_DTPrintPreview
 
             Dim _careObj As New CareDeskBLL
             Dim dtdoc As New DataTable
-            sAppPath = Server.MapPath("~") + "\Html\"
+            sAppPath = Server.MapPath("~") + "\html\"
             ofile = New System.IO.FileInfo(sAppPath + "DTNutritionAssessPaedia.html")
             ssr = ofile.OpenText()
             exphtml = Server.HtmlDecode(ssr.ReadToEnd())
