@@ -30,6 +30,7 @@ Public Class SiteFixture
         listener.Stop()
         Dim start As New ProcessStartInfo("sh", Path.Combine(repo, "start.sh") & " " & port)
         start.Environment("WEB_ROOT") = Root
+        start.Environment("TMPDIR") = Root
         Site = Process.Start(start)
         BaseAddress = New Uri("http://127.0.0.1:" & port & "/")
         Dim probe As New HttpClient()

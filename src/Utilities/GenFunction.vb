@@ -24,8 +24,8 @@ Namespace Utilities
         End Sub
 
         ''' <summary>
-        ''' Fills the hospital's name and address into a print template. The prints here pass "" as the
-        ''' header image.
+        ''' Fills the hospital's name and address into a print template's [HospitalName] and [HospitalAddress].
+        ''' The prints here pass "" as the header image.
         ''' </summary>
         Public Sub HospitalInformation(ByRef html As String, ByVal strImage As String)
             Dim hospital As HospitalSettingsDto = New SettingsBLL().GetHospitalSettings()
