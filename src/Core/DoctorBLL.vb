@@ -5,7 +5,7 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' by the prints, which pass "".
         ''' </summary>
         Public Function GetDatatable(ByVal strCondition As String, ByVal strOrderBy As String, ByVal strFields As String, ByVal strJoin As String) As DataTable
-            Return DataAccess.GetDataTable("SELECT A.DO_CODE, A.DOC_NAME AS DocName, A.DOC_QUALIFICATION AS DocQualification, A.DOC_DEPARTMENT AS DocSpeciality FROM DOCTOR A WHERE " & strCondition)
+            Return DataAccess.GetDataTable("SELECT A.DOC_NAME AS DocName, A.DOC_QUALIFICATION AS DocQualification, A.DOC_DEPARTMENT AS DocSpeciality FROM DOCTOR A WHERE " & strCondition)
         End Function
     End Class
 End Namespace

@@ -10,7 +10,8 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' The patient's record. The other arguments are not used by the prints, which pass "".
         ''' </summary>
         Public Function GetPatientById(ByVal strPtNo As String, ByVal strName As String, ByVal strMobile As String, ByVal strFromDate As String, ByVal strToDate As String) As DataTable
-            Return DataAccess.GetDataTable("SELECT * FROM PATIENT WHERE PT_NO = @p0", strPtNo)
+            Return DataAccess.GetDataTable("SELECT PTC_SEX, PTN_YEARAGE, PTN_MONTHAGE, PTN_DAYAGE, PTC_TITLE, PTC_PTNAME, PTD_DOB, " &
+                "PTC_LOADD1, PTC_LOADD2 FROM PATIENT WHERE PT_NO = @p0", strPtNo)
         End Function
     End Class
 End Namespace
