@@ -39,10 +39,11 @@ Public Class SummaryTests
 
     <Fact>
     Public Sub NpoNotesOnTheBookingDaysAndTheNpoList()
-        Dim rows As String() = DietRows(Print("IP1"))
+        Dim html As String = Print("IP1")
+        Dim rows As String() = DietRows(html)
         Assert.Equal({"02/12/2026|", "03/12/2026|NPO STARTED|", "04/12/2026|STOPPED|", "05/12/2026|NO FOOD STARTED|"},
                      rows.Where(Function(r) Regex.IsMatch(r, "^\d\d/")).ToArray())
-        Dim npo As String = Regex.Replace(Print("IP1"), "\s+", " ")
+        Dim npo As String = Regex.Replace(html, "\s+", " ")
         Assert.Contains("NPO STARTED ON :</b> 03/12/2026", npo)
         Assert.Contains("NPO STOPPED ON :</b> 04/12/2026", npo)
         Assert.DoesNotContain("05/12/2026 </br>", npo)
@@ -50,8 +51,9 @@ Public Class SummaryTests
 
     <Fact>
     Public Sub StoppedDietIsInTheStopTable()
-        Dim html As String = Regex.Replace(Print("IP1"), "\s+", " ")
-        Assert.Contains("|5||Breakfast|Diabetic||Stopped|Yes", String.Join(vbLf, DietRows(Print("IP1"))))
+        Dim page As String = Print("IP1")
+        Dim html As String = Regex.Replace(page, "\s+", " ")
+        Assert.Contains("|5||Breakfast|Diabetic||Stopped|Yes", String.Join(vbLf, DietRows(page)))
         Assert.Matches("STOP DIET DETAILS .*<td class='TableData'>1</td> <td class='TableData'> 04/12/2026 </td> <td class='TableData'> Regular </td> <td class='TableData'> Diabetic </td> <td class='TableData'> Breakfast </td>", html)
         Assert.DoesNotContain("<td class='TableData'>2</td>", html.Substring(html.IndexOf("STOP DIET DETAILS")))
     End Sub

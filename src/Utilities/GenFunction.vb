@@ -11,7 +11,7 @@ Namespace Utilities
     ''' </summary>
     Public Class GenFunction
         ' The forms in which the database and the request hand dates over.
-        Private Shared ReadOnly DateFormats As String() = {"dd/MM/yyyy", "dd/MM/yyyy HH:mm:ss", "dd/MM/yyyy HH:mm", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm"}
+        Private Shared ReadOnly DateFormats As String() = {"dd/MM/yyyy", "dd/MM/yyyy HH:mm:ss", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss"}
 
         ''' <summary>
         ''' Sends a request without a signed-in user to the sign-in page, which returns to this request.
@@ -59,7 +59,7 @@ Namespace Utilities
         ''' Parses text written in one of the formats into result; False when it fits none.
         ''' </summary>
         Public Function ConvertToDate(ByVal strDate As String, ByRef result As Date, ByVal ParamArray formats As String()) As Boolean
-            Return Date.TryParseExact(Convert.ToString(strDate).Trim(), formats, CultureInfo.InvariantCulture, DateTimeStyles.None, result)
+            Return Date.TryParseExact(strDate, formats, CultureInfo.InvariantCulture, DateTimeStyles.None, result)
         End Function
     End Class
 End Namespace
