@@ -148,6 +148,8 @@ Partial Public Class Dietary_DTPrintPreview
                 If Not IsDBNull(DtVisit.Rows(0)("ptc_loadd1")) Then
                     adress = DtVisit.Rows(0)("ptc_loadd1")
                     exphtml = exphtml.Replace("[Address1]", adress)
+                Else
+                    exphtml = exphtml.Replace("[Address1]", "")
                 End If
                 If Not IsDBNull(DtVisit.Rows(0)("ptc_loadd3")) Then
                     exphtml = exphtml.Replace("[Address2]", DtVisit.Rows(0)("ptc_loadd3"))
@@ -693,6 +695,8 @@ Partial Public Class Dietary_DTPrintPreview
                 If Not IsDBNull(DtVisit.Rows(0)("ptc_loadd1")) Then
                     adress = DtVisit.Rows(0)("ptc_loadd1")
                     exphtml = exphtml.Replace("[Address1]", adress)
+                Else
+                    exphtml = exphtml.Replace("[Address1]", "")
                 End If
                 If Not IsDBNull(DtVisit.Rows(0)("ptc_loadd3")) Then
                     exphtml = exphtml.Replace("[Address2]", DtVisit.Rows(0)("ptc_loadd3"))
@@ -744,10 +748,10 @@ Partial Public Class Dietary_DTPrintPreview
                         sb.AppendLine("<td class='TableData' align='left' style='width:5px;'>" & row("DFD_DATETIME") & "</td>")
                     End If
                     If Not IsDBNull(row("DFC_DIETPRESC")) Then
-                        sb.AppendLine("<td class='TableData' align='left' style='width:5px;'>" & row("DFC_DIETPRESC") & "</td>")
+                        sb.AppendLine("<td class='TableData' align='left' style='width:5px;'>" & HttpUtility.HtmlEncode(row("DFC_DIETPRESC")) & "</td>")
                     End If
                     If Not IsDBNull(row("DFC_DIETINTAKE")) Then
-                        sb.AppendLine("<td class='TableData' align='left' style='width:5px;'>" & row("DFC_DIETINTAKE") & "</td>")
+                        sb.AppendLine("<td class='TableData' align='left' style='width:5px;'>" & HttpUtility.HtmlEncode(row("DFC_DIETINTAKE")) & "</td>")
                     End If
                     sb.AppendLine("</tr>")
                 Next
@@ -924,7 +928,7 @@ Partial Public Class Dietary_DTPrintPreview
                     strTable += "<td bgcolor='#F5F5F5'>Admit Date</td>"
 
                     If Not IsDBNull(dt.Rows(0)("AdmitDate")) Then
-                        strTable += "<td class='PatientDetails'><strong>" & _objGenFunction.GetDateString(dt.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:m:ss tt") & "</strong></td>"
+                        strTable += "<td class='PatientDetails'><strong>" & _objGenFunction.GetDateString(dt.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:mm:ss tt") & "</strong></td>"
                     Else
                         strTable += "<td><strong></strong></td>"
                     End If
@@ -1185,7 +1189,7 @@ Partial Public Class Dietary_DTPrintPreview
                     End If
                     If Not IsDBNull(dt.Rows(0)("DNC_OTHERDIAGNOSIS")) Then
                         strDetail.AppendLine("<tr>")
-                        strDetail.AppendLine("<td class='TableData' align='left' style='width:40%;'>Others: " & dt.Rows(0)("DNC_OTHERDIAGNOSIS") & "</td>")
+                        strDetail.AppendLine("<td class='TableData' align='left' style='width:40%;'>Others: " & HttpUtility.HtmlEncode(dt.Rows(0)("DNC_OTHERDIAGNOSIS")) & "</td>")
                         strDetail.AppendLine("<td></td></tr>")
                     End If
                 End If
@@ -1232,7 +1236,7 @@ Partial Public Class Dietary_DTPrintPreview
                     ElseIf dt.Rows(0)("DNC_FOODPREFER") = 1 Then
                         strDetail.AppendLine("<td class='TableData' align='left' style='width:40%;'>NON-VEG</td>")
                     Else
-                        strDetail.AppendLine("<td class='TableData' align='left' style='width:40%;'>Others: " & dt.Rows(0)("DNC_FOODPREFEROTHER") & "</td>")
+                        strDetail.AppendLine("<td class='TableData' align='left' style='width:40%;'>Others: " & HttpUtility.HtmlEncode(dt.Rows(0)("DNC_FOODPREFEROTHER")) & "</td>")
                     End If
 
                     strDetail.AppendLine("</tr>")
@@ -1243,7 +1247,7 @@ Partial Public Class Dietary_DTPrintPreview
                 If Not IsDBNull(dt.Rows(0)("DNC_DIETPRESCRIBED")) Then
                     strDetail.AppendLine("<tr>")
                     strDetail.AppendLine("<th class='TableHead' align='left' colspan='2' style='width:40%;'><b>Prescribed Diet</b></th></tr><tr><td></td><td></td></tr>")
-                    strDetail.AppendLine("<td class='TableData' colspan='2' align='left' style='width:40%;'>" & dt.Rows(0)("DNC_DIETPRESCRIBED") & "</td>")
+                    strDetail.AppendLine("<td class='TableData' colspan='2' align='left' style='width:40%;'>" & HttpUtility.HtmlEncode(dt.Rows(0)("DNC_DIETPRESCRIBED")) & "</td>")
                     strDetail.AppendLine("</tr>")
                 End If
                 strDetail.AppendLine("</table>")
@@ -1324,7 +1328,7 @@ Partial Public Class Dietary_DTPrintPreview
             strTable += "<td bgcolor='#F5F5F5'>Admit Date</td>"
 
             If Not IsDBNull(dtAddress.Rows(0)("AdmitDate")) Then
-                strTable += "<td class='PatientDetails'><strong>" & _objGenFunction.GetDateString(dtAddress.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:m:ss tt") & "</strong></td>"
+                strTable += "<td class='PatientDetails'><strong>" & _objGenFunction.GetDateString(dtAddress.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:mm:ss tt") & "</strong></td>"
             Else
                 strTable += "<td><strong></strong></td>"
             End If

@@ -28,6 +28,7 @@ Public Class FollowupTests
         Dim html As String = Print("P3", "V2")
         Assert.Contains("TEE (kcal)</td><td></td>", html)
         Assert.Contains("Weight (kg)</td><td>55</td>", html)
+        Assert.Contains(">Ate &lt;50% of tray</td>", html)
     End Sub
 
     <Fact>

@@ -43,7 +43,7 @@ Public Class NutritionTests
     Public Sub SectionsShowOnlyWhenTheirFlagsAreSet()
         Dim html As String = Print("IP1", "IP")
         For Each text As String In {"FEEDING", "Chewing or swallowing difficulty", "TPN/PPN/Tube feeding", "GI SYMPTOMS", "'>Nausea<",
-                                    "Chronic Diarrhoea", "PRESENTING PROBLEM / DIAGNOSIS", "'>Sepsis<", "'>Obesity<", "Others: Anaemia"}
+                                    "Chronic Diarrhoea", "PRESENTING PROBLEM / DIAGNOSIS", "'>Sepsis<", "'>Obesity<", "Others: Anaemia, Hb &lt;10"}
             Assert.Contains(text, html)
         Next
         For Each text As String In {"poor oral intake", "Loss of appetite", "Vomiting", "'>Malnutrition<", "Dysphagia", "Juvenile Diabetes"}

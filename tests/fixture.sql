@@ -31,14 +31,14 @@ INSERT INTO DIET_FOLLOWUP (DFC_SLNO, PT_NO, DO_CODE, DFC_VISITNO, DFC_OPIP, DFN_
  (1, 'P1', 'D1', 'V1', 'OP', 170, 80, 27.7, 64, 1900, '2026-11-01 10:00:00', 'Low fat diet', 'Poor intake'),
  (3, 'P1', 'D1', 'V1', 'OP', 171, 76.5, 26.2, 61, 1750, '2026-12-01 10:00:00', 'Diabetic diet', 'Good intake'),
  (2, 'P1', 'D1', 'V1', 'OP', 170, 78, 27, 62, 1800, '2026-11-15 10:00:00', 'Soft diet', 'Fair intake'),
- (4, 'P3', 'D1', 'V2', 'OP', 160, 55, 21.5, 44, NULL, '2026-12-02 11:00:00', 'Normal diet', 'Good');
+ (4, 'P3', 'D1', 'V2', 'OP', 160, 55, 21.5, 44, NULL, '2026-12-02 11:00:00', 'Normal diet', 'Ate <50% of tray');
 
 -- Paediatric nutrition: P2's admission IP1 (every section) and visit V5 (measures only).
 INSERT INTO NUTRITION_ASSESSMENT_PAED (PT_NO, DNC_IPNO, DNC_VISITNO, DNN_HEADCIRC, DNN_MIDUPARMCIRC, DNN_WEIGHT,
     DNN_WEIGHTFORHEIGHT, DNN_HEIGHT, DNN_HEIGHTFORAGE, DNC_WEIGHTFORHEIGHTWASTING, DNV_HEIGHTFORAGESTUNTING,
     DNC_CHEWORSWALLOWDIFF, DNC_TPNPPNTUBEFEED, DNC_NAUSEA, DNC_DIARRHOEA, DNC_SEPSIS, DNC_OBESITY, DNC_OTHERDIAGNOSIS,
     DNC_SURGINTERVENTION, DNC_DROOLINGSALIVA, DNC_LACTOINTOLERENCE, DNC_FOODPREFER, DNC_FOODPREFEROTHER, DNC_DIETPRESCRIBED) VALUES
- ('P2', 'IP1', '', 48, 15, 15, 16, 100, 105, 2, 1, 1, 1, 1, 1, 1, 1, 'Anaemia', 0, 1, 0, 2, 'Eggs only', 'High protein diet'),
+ ('P2', 'IP1', '', 48, 15, 15, 16, 100, 105, 2, 1, 1, 1, 1, 1, 1, 1, 'Anaemia, Hb <10', 0, 1, 0, 2, 'Eggs only', 'High protein diet'),
  ('P2', '', 'V5', 0, 0, 14, 0, 98, 0, 0, 0, 0, 0, 0, 0, 0, 0, NULL, -1, -1, -1, -1, NULL, NULL);
 
 -- Diet bookings of IP1: running on the 2nd, cancelled for NPO on the 3rd, running again on the 4th (NPO
