@@ -49,126 +49,97 @@ Namespace ASP
         ''' </summary>
         Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
             Get
-                Dim result As Boolean = False
-                Return result
+                Return False
             End Get
         End Property
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control2() As HtmlTitle
-            Dim result As HtmlTitle
-            Dim title As New HtmlTitle()
-            result = title
-            Return result
+        Private Function __BuildControlTitle() As HtmlTitle
+            Return New HtmlTitle()
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control3() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlBlueStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../CSS/bluestyle.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control4() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlReportStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../CSS/StyleReport.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control5() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlEmrStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../CSS/EMRStyle.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control6() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlPatientRecordStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../css/EMRPatientRecord.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control7() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlJQueryUIStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control8() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlEditorContentStyleLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "../ckeditor/contents.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(link, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control9() As HtmlLink
-            Dim result As HtmlLink
+        Private Function __BuildControlFaviconLink() As HtmlLink
             Dim link As New HtmlLink()
             CType(link, IAttributeAccessor).SetAttribute("rel", "shortcut icon")
             link.Href = "../img/favicon.ico"
-            result = link
-            Return result
+            Return link
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlHead1() As HtmlHead
-            Dim result As HtmlHead
             ' Control order matters: __RenderHead1 reads the children by index. Index 0 is the
             ' title, and indexes 1 to 7 are the seven links in the order they are added below.
             Dim head As New HtmlHead("head")
             Head1 = head
             head.ID = "Head1"
-            Dim title As HtmlTitle = __BuildControl__control2()
-            Dim link1, link2, link3, link4, link5, link6, link7 As HtmlLink
             Dim parser As IParserAccessor = head
-            parser.AddParsedSubObject(title)
-            link1 = __BuildControl__control3()
-            parser.AddParsedSubObject(link1)
-            link2 = __BuildControl__control4()
-            parser.AddParsedSubObject(link2)
-            link3 = __BuildControl__control5()
-            parser.AddParsedSubObject(link3)
-            link4 = __BuildControl__control6()
-            parser.AddParsedSubObject(link4)
-            link5 = __BuildControl__control7()
-            parser.AddParsedSubObject(link5)
-            link6 = __BuildControl__control8()
-            parser.AddParsedSubObject(link6)
-            link7 = __BuildControl__control9()
-            parser.AddParsedSubObject(link7)
+            parser.AddParsedSubObject(__BuildControlTitle())
+            parser.AddParsedSubObject(__BuildControlBlueStyleLink())
+            parser.AddParsedSubObject(__BuildControlReportStyleLink())
+            parser.AddParsedSubObject(__BuildControlEmrStyleLink())
+            parser.AddParsedSubObject(__BuildControlPatientRecordStyleLink())
+            parser.AddParsedSubObject(__BuildControlJQueryUIStyleLink())
+            parser.AddParsedSubObject(__BuildControlEditorContentStyleLink())
+            parser.AddParsedSubObject(__BuildControlFaviconLink())
             ' Rendering goes through __RenderHead1 instead of the default, so the script tags can
             ' be placed between specific stylesheet links.
             head.SetRenderMethodDelegate(New RenderMethod(AddressOf __RenderHead1))
-            result = head
-            Return result
+            Return head
         End Function
 
         ''' <summary>
@@ -264,31 +235,25 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlspTitle() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim span As New HtmlGenericControl("span")
             spTitle = span
             span.ID = "spTitle"
             Dim parser As IParserAccessor = span
             parser.AddParsedSubObject(New LiteralControl("Print Preview"))
-            result = span
-            Return result
+            Return span
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlTitleDIv() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim div As New HtmlGenericControl("div")
             TitleDIv = div
             ' The TitleDisplay class is the selector the script uses to hide this title block.
             CType(div, IAttributeAccessor).SetAttribute("class", "TitleDisplay")
             div.ID = "TitleDIv"
-            Dim titleSpan As HtmlGenericControl
             Dim parser As IParserAccessor = div
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        "))
-            titleSpan = __BuildControlspTitle()
-            parser.AddParsedSubObject(titleSpan)
-            result = div
-            Return result
+            parser.AddParsedSubObject(__BuildControlspTitle())
+            Return div
         End Function
 
         ''' <summary>
@@ -297,57 +262,48 @@ Namespace ASP
         ''' </summary>
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControllblid() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             lblid = label
             label.ID = "lblid"
             CType(label, IAttributeAccessor).SetAttribute("class", "BlueRoundBox")
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            result = label
-            Return result
+            Return label
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControllblPatient() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             lblPatient = label
             label.ID = "lblPatient"
             CType(label, IAttributeAccessor).SetAttribute("class", "RedRoundBox")
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            result = label
-            Return result
+            Return label
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControllblAge() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             lblAge = label
             label.ID = "lblAge"
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            result = label
-            Return result
+            Return label
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControllblSex() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim label As New HtmlGenericControl("label")
             lblSex = label
             label.ID = "lblSex"
             Dim parser As IParserAccessor = label
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            result = label
-            Return result
+            Return label
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlimgPrint() As HtmlImage
-            Dim result As HtmlImage
             Dim image As New HtmlImage()
             imgPrint = image
             image.Src = "../Img/Icon_Print.jpg"
@@ -355,13 +311,11 @@ Namespace ASP
             CType(image, IAttributeAccessor).SetAttribute("title", "Print Report")
             CType(image, IAttributeAccessor).SetAttribute("style", "border: none;")
             image.ID = "imgPrint"
-            result = image
-            Return result
+            Return image
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlgrdList() As GridView
-            Dim result As GridView
             Dim grid As New GridView()
             grdList = grid
             ' The skin must be applied before the explicit settings below, so those settings
@@ -373,88 +327,65 @@ Namespace ASP
             ' data fields are not turned into columns on their own.
             grid.AutoGenerateColumns = False
             grid.GridLines = GridLines.None
-            Dim sizedGrid As GridView = grid
-            Dim width As New Unit(100.0R, UnitType.Percentage)
-            sizedGrid.Width = width
+            grid.Width = New Unit(100.0R, UnitType.Percentage)
             ' This centers the empty-data row, which is shown when the bound source has no rows.
             grid.EmptyDataRowStyle.HorizontalAlign = HorizontalAlign.Center
-            result = grid
-            Return result
+            Return grid
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlPrintAreaDiv() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim div As New HtmlGenericControl("div")
             PrintAreaDiv = div
             div.ID = "PrintAreaDiv"
             CType(div, IAttributeAccessor).SetAttribute("style", "display: block")
-            Dim grid As GridView
             Dim parser As IParserAccessor = div
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            grid = __BuildControlgrdList()
-            parser.AddParsedSubObject(grid)
+            parser.AddParsedSubObject(__BuildControlgrdList())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        "))
-            result = div
-            Return result
+            Return div
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControlform1() As HtmlForm
-            Dim result As HtmlForm
             Dim form As New HtmlForm()
             form1 = form
             form.ID = "form1"
-            Dim titleDiv, idLabel, patientLabel, ageLabel, sexLabel As HtmlGenericControl
-            Dim printImage As HtmlImage
-            Dim printArea As HtmlGenericControl
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
-            titleDiv = __BuildControlTitleDIv()
-            parser.AddParsedSubObject(titleDiv)
+            parser.AddParsedSubObject(__BuildControlTitleDIv())
             ' divPatientDet starts hidden by its inline style, so the four labels stay invisible
             ' until a script or style shows the div.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <div id=""PGBorder"" style="""">" & vbCrLf & "        <div id=""divPatientDet"" style=""position: absolute; right: 33%; margin: -31px; z-index: 30;" & vbCrLf & "            font-size: 14px; display: none;"">" & vbCrLf & "            "))
-            idLabel = __BuildControllblid()
-            parser.AddParsedSubObject(idLabel)
+            parser.AddParsedSubObject(__BuildControllblid())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            &nbsp;" & vbCrLf & "            "))
-            patientLabel = __BuildControllblPatient()
-            parser.AddParsedSubObject(patientLabel)
+            parser.AddParsedSubObject(__BuildControllblPatient())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            &nbsp;" & vbCrLf & "            "))
-            ageLabel = __BuildControllblAge()
-            parser.AddParsedSubObject(ageLabel)
+            parser.AddParsedSubObject(__BuildControllblAge())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            &nbsp;" & vbCrLf & "            "))
-            sexLabel = __BuildControllblSex()
-            parser.AddParsedSubObject(sexLabel)
+            parser.AddParsedSubObject(__BuildControllblSex())
             ' The print image is wrapped in an anchor that calls window.print in the browser, so
             ' printing needs no postback.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        </div>" & vbCrLf & "        <div id=""divTools"" class=""tblReportTools"" style=""vertical-align: middle;"">" & vbCrLf & "            <a href=""javascript:window.print();"">" & vbCrLf & "                "))
-            printImage = __BuildControlimgPrint()
-            parser.AddParsedSubObject(printImage)
+            parser.AddParsedSubObject(__BuildControlimgPrint())
             ' imgbtnclose is plain markup, not a server control, so server code cannot reach it.
             ' The script finds it by id only.
             parser.AddParsedSubObject(New LiteralControl("</a>" & vbCrLf & "            " & vbCrLf & "            <img id=""imgbtnclose"" alt=""Close"" title=""Close"" src=""../img/Icon_Close.jpg"" style=""border: none;""" & vbCrLf & "                onclick="""" />" & vbCrLf & "        </div>" & vbCrLf & "        "))
-            printArea = __BuildControlPrintAreaDiv()
-            parser.AddParsedSubObject(printArea)
+            parser.AddParsedSubObject(__BuildControlPrintAreaDiv())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    "))
-            result = form
-            Return result
+            Return form
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControlTree(__ctrl As dietary_dtprintpreview_aspx)
             InitializeCulture()
-            Dim head As HtmlHead
-            Dim form As HtmlForm
             Dim parser As IParserAccessor = __ctrl
             ' The XHTML Transitional doctype is written before the head and puts browsers in
             ' standards mode. The report stylesheets are laid out under that mode.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            head = __BuildControlHead1()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(__BuildControlHead1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            form = __BuildControlform1()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(__BuildControlform1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 
@@ -474,8 +405,7 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Public Overrides Function GetTypeHashCode() As Integer
-            Dim result As Integer = -1486618009
-            Return result
+            Return -1486618009
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
