@@ -80,15 +80,7 @@ Partial Public Class Dietary_DTPrintPreview
             objGenFunction.HospitalInformation(exphtml, "")
             Dim strfield As String = ""
             Dim strValue As String = ""
-            Dim argpara(6) As String
-            argpara(0) = "pt_no='"
-            argpara(1) = _ptno
-            argpara(2) = "'and do_code='"
-            argpara(3) = _docode
-            argpara(4) = "' and vsc_slno='"
-            argpara(5) = _vscslno
-            argpara(6) = "'"
-            strfield = String.Concat(argpara)
+            strfield = "pt_no='" & _ptno & "'and do_code='" & _docode & "' and vsc_slno='" & _vscslno & "'"
 
             DtVisit = objpsych.GetSubglobalAssessmentPrint(_ptno, _vscslno, _docode, _pttype)
             If DtVisit.Rows.Count > 0 Then
@@ -627,15 +619,7 @@ Partial Public Class Dietary_DTPrintPreview
             objGenFunction.HospitalInformation(exphtml, "")
             Dim strfield As String = ""
             Dim strValue As String = ""
-            Dim argpara(6) As String
-            argpara(0) = "pt_no='"
-            argpara(1) = _ptno
-            argpara(2) = "'and do_code='"
-            argpara(3) = _docode
-            argpara(4) = "' and vsc_slno='"
-            argpara(5) = _vscslno
-            argpara(6) = "'"
-            strfield = String.Concat(argpara)
+            strfield = "pt_no='" & _ptno & "'and do_code='" & _docode & "' and vsc_slno='" & _vscslno & "'"
 
             DtVisit = objpsych.GetDietAssesmentFollowupPrint(_ptno, _vscslno, _docode, _pttype)
             If DtVisit.Rows.Count > 0 Then
@@ -1365,7 +1349,7 @@ Partial Public Class Dietary_DTPrintPreview
         If (addScriptTag = True) Then
             Script = "$(document).ready(function() {   " & Script & "});"
         End If
-        ScriptManager.RegisterClientScriptBlock(Me, Me.[GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
     End Sub
 
     Private Function GetGender(ByVal GenderCode As String) As String
