@@ -59,7 +59,7 @@ Partial Public Class Dietary_DTPrintPreview
         Dim strHtmlName As String = ""
         Dim intslno As Integer = 0
         Dim dtValue As New SubGlobalAssessScoreDto
-        Dim objpsych As New SubGlobalAssessScoreBLL
+        Dim objAssessment As New SubGlobalAssessScoreBLL
         Dim objSetting As New SettingsBLL
         Dim DtVisit As New DataTable
 
@@ -82,7 +82,7 @@ Partial Public Class Dietary_DTPrintPreview
             Dim strValue As String = ""
             strfield = "pt_no='" & _ptno & "'and do_code='" & _docode & "' and vsc_slno='" & _vscslno & "'"
 
-            DtVisit = objpsych.GetSubglobalAssessmentPrint(_ptno, _vscslno, _docode, _pttype)
+            DtVisit = objAssessment.GetSubglobalAssessmentPrint(_ptno, _vscslno, _docode, _pttype)
             If DtVisit.Rows.Count > 0 Then
 
                 exphtml = exphtml.Replace("[PatientID]", DtVisit.Rows(0)("pt_no"))
@@ -326,7 +326,7 @@ Partial Public Class Dietary_DTPrintPreview
         Dim strHtmlName As String = ""
         Dim intslno As Integer = 0
         Dim dtValue As New DTAssessmentFollowupDto
-        Dim objpsych As New DTAssesmentFollowupBLL
+        Dim objAssessment As New DTAssesmentFollowupBLL
         Dim objSetting As New SettingsBLL
         Dim DtVisit As New DataTable
 
@@ -489,14 +489,14 @@ Partial Public Class Dietary_DTPrintPreview
                 sb.AppendLine("<div class='SubText'> NPO DETAILS </div><br />")
                 sb.AppendLine("<div style='font-weight: bold;'>")
 
-                For Each _rowNWpo As DataRow In dtNposumm.Rows
+                For Each _rowNpo As DataRow In dtNposumm.Rows
                     sb.AppendLine(" </br>")
-                    If Not IsDBNull(_rowNWpo("SDC_NPO")) AndAlso _rowNWpo("SDC_NPO") = "Y" Then
-                        sb.AppendLine("<b> &nbsp; NPO STARTED ON :</b> " & _rowNWpo("SDD_DATE"))
+                    If Not IsDBNull(_rowNpo("SDC_NPO")) AndAlso _rowNpo("SDC_NPO") = "Y" Then
+                        sb.AppendLine("<b> &nbsp; NPO STARTED ON :</b> " & _rowNpo("SDD_DATE"))
                         sb.AppendLine(" </br>")
                     End If
-                    If Not IsDBNull(_rowNWpo("SDC_RESTART")) AndAlso _rowNWpo("SDC_RESTART") = "Y" Then
-                        sb.AppendLine("<b> &nbsp; NPO STOPPED ON :</b> " & _rowNWpo("SDD_DATE"))
+                    If Not IsDBNull(_rowNpo("SDC_RESTART")) AndAlso _rowNpo("SDC_RESTART") = "Y" Then
+                        sb.AppendLine("<b> &nbsp; NPO STOPPED ON :</b> " & _rowNpo("SDD_DATE"))
                         sb.AppendLine(" </br>")
                     End If
                 Next
@@ -597,7 +597,7 @@ Partial Public Class Dietary_DTPrintPreview
         Dim strHtmlName As String = ""
         Dim intslno As Integer = 0
         Dim dtValue As New DTAssessmentFollowupDto
-        Dim objpsych As New DTAssesmentFollowupBLL
+        Dim objAssessment As New DTAssesmentFollowupBLL
         Dim objSetting As New SettingsBLL
         Dim DtVisit As New DataTable
 
@@ -621,7 +621,7 @@ Partial Public Class Dietary_DTPrintPreview
             Dim strValue As String = ""
             strfield = "pt_no='" & _ptno & "'and do_code='" & _docode & "' and vsc_slno='" & _vscslno & "'"
 
-            DtVisit = objpsych.GetDietAssesmentFollowupPrint(_ptno, _vscslno, _docode, _pttype)
+            DtVisit = objAssessment.GetDietAssesmentFollowupPrint(_ptno, _vscslno, _docode, _pttype)
             If DtVisit.Rows.Count > 0 Then
 
                 exphtml = exphtml.Replace("[PatientID]", DtVisit.Rows(0)("pt_no"))
